@@ -303,7 +303,7 @@ Module MR540_DLL
     Public Declare Sub Nmc_WriteReg4 Lib "MR540_DLL.dll" (ByVal No As Integer, ByVal IcNo As Integer, ByVal wdata As Integer)
 
     'WR5レジスタ書込み
-    Public Declare Sub Nmc_WriteReg5 Lib "MR540_DLL.dll" (ByVal No As Integer, ByVal IcNo As Integer, ByVal wdata As Integer)
+    Public Declare Function Nmc_WriteReg5 Lib "MR540_DLL.dll" (ByVal No As Integer, ByVal IcNo As Integer, ByVal wdata As Integer) As Integer
 
     'WR6レジスタ書込み
     Public Declare Sub Nmc_WriteReg6 Lib "MR540_DLL.dll" (ByVal No As Integer, ByVal IcNo As Integer, ByVal wdata As Integer)
@@ -337,7 +337,7 @@ Module MR540_DLL
     '======================================================================
 
     ' 速度レンジの設定
-    Public Declare Sub Nmc_Range Lib "MR540_DLL.dll" (ByVal No As Integer, ByVal IcNo As Integer, ByVal Axis As Integer, ByVal wdata As Integer)
+    Public Declare Function Nmc_Range Lib "MR540_DLL.dll" (ByVal No As Integer, ByVal IcNo As Integer, ByVal Axis As Integer, ByVal wdata As Integer) As Integer
 
     ' ジャーク値の設定
     Public Declare Sub Nmc_Jerk Lib "MR540_DLL.dll" (ByVal No As Integer, ByVal IcNo As Integer, ByVal Axis As Integer, ByVal wdata As Integer)
@@ -349,16 +349,16 @@ Module MR540_DLL
     Public Declare Sub Nmc_Dec Lib "MR540_DLL.dll" (ByVal No As Integer, ByVal IcNo As Integer, ByVal Axis As Integer, ByVal wdata As Integer)
 
     ' 起動速度の設定
-    Public Declare Sub Nmc_StartSpd Lib "MR540_DLL.dll" (ByVal No As Integer, ByVal IcNo As Integer, ByVal Axis As Integer, ByVal wdata As Integer)
+    Public Declare Function Nmc_StartSpd Lib "MR540_DLL.dll" (ByVal No As Integer, ByVal IcNo As Integer, ByVal Axis As Integer, ByVal wdata As Integer) As Integer
 
     ' 運転速度の設定
-    Public Declare Sub Nmc_Speed Lib "MR540_DLL.dll" (ByVal No As Integer, ByVal IcNo As Integer, ByVal Axis As Integer, ByVal wdata As Integer)
+    Public Declare Function Nmc_Speed Lib "MR540_DLL.dll" (ByVal No As Integer, ByVal IcNo As Integer, ByVal Axis As Integer, ByVal wdata As Integer) As Integer
 
     ' 中心速度の設定
     Public Declare Sub Nmc_Center Lib "MR540_DLL.dll" (ByVal No As Integer, ByVal IcNo As Integer, ByVal Axis As Integer, ByVal wdata As Integer)
 
     ' LP値の設定
-    Public Declare Sub Nmc_Lp Lib "MR540_DLL.dll" (ByVal No As Integer, ByVal IcNo As Integer, ByVal Axis As Integer, ByVal wdata As Integer)
+    Public Declare Function Nmc_Lp Lib "MR540_DLL.dll" (ByVal No As Integer, ByVal IcNo As Integer, ByVal Axis As Integer, ByVal wdata As Integer) As Integer
 
     ' EP値の設定
     Public Declare Sub Nmc_Ep Lib "MR540_DLL.dll" (ByVal No As Integer, ByVal IcNo As Integer, ByVal Axis As Integer, ByVal wdata As Integer)

@@ -1,0 +1,81 @@
+Imports System.Reflection
+Imports System.Threading
+Imports System.Windows.Forms
+
+''' <summary>
+''' Runs a program's own start (its Sub Main) on a UI thread of its own, as the program runs it,
+''' and lets a test act on its form from outside as a user would.
+''' </summary>
+Public NotInheritable Class FormRunner(Of T As Form)
+    Implements IDisposable
+
+    Private ReadOnly uiThread As Thread
+    Private ReadOnly errors As New List(Of Exception)
+    Public ReadOnly Form As T
+
+    Public Sub New(ByVal start As ThreadStart)
+        AddHandler Application.ThreadException, AddressOf OnError
+        uiThread = New Thread(start)
+        uiThread.SetApartmentState(ApartmentState.STA)
+        uiThread.IsBackground = True
+        uiThread.Start()
+        WaitUntil(Function() FindForm() IsNot Nothing AndAlso FindForm().IsHandleCreated)
+        Form = FindForm()
+        ' The message loop takes this call once Load has run.
+        Form.Invoke(New MethodInvoker(Sub() Return))
+    End Sub
+
+    Private Shared Function FindForm() As T
+        Return Application.OpenForms.OfType(Of T)().FirstOrDefault()
+    End Function
+
+    Private Sub OnError(ByVal sender As Object, ByVal e As ThreadExceptionEventArgs)
+        errors.Add(e.Exception)
+    End Sub
+
+    ''' <summary>Runs an action on the form's thread and waits for it.</summary>
+    Public Sub Ui(ByVal action As Action)
+        Form.Invoke(action)
+    End Sub
+
+    Public Function Ui(Of R)(ByVal func As Func(Of R)) As R
+        Return DirectCast(Form.Invoke(func), R)
+    End Function
+
+    ''' <summary>Clicks a button without waiting, for a click that may open a message box.</summary>
+    Public Sub ClickLater(ByVal button As Button)
+        Form.BeginInvoke(New Action(AddressOf button.PerformClick))
+    End Sub
+
+    ''' <summary>Waits for the message box that the form shows, closes it and returns its text.</summary>
+    Public Function CloseMessageBox() As String
+        Dim box As Form = Nothing
+        WaitUntil(Function()
+                      box = Application.OpenForms.Cast(Of Form)().FirstOrDefault(Function(f) f.GetType().Name = "MessageBoxForm")
+                      Return box IsNot Nothing AndAlso box.Visible
+                  End Function)
+        Dim text = CStr(box.GetType().GetField("msgbox_text", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(box))
+        box.Invoke(New Action(AddressOf box.Close))
+        WaitUntil(Function() Not box.Visible)
+        Return text
+    End Function
+
+    Public Shared Sub WaitUntil(ByVal condition As Func(Of Boolean), Optional ByVal seconds As Integer = 10)
+        Dim limit = DateTime.Now.AddSeconds(seconds)
+        Do Until condition()
+            If DateTime.Now > limit Then Throw New TimeoutException("condition not met")
+            Thread.Sleep(20)
+        Loop
+    End Sub
+
+    ''' <summary>Closes the form as the window's close box does and waits for the start to end.</summary>
+    Public Sub Dispose() Implements IDisposable.Dispose
+        If uiThread.IsAlive Then
+            Form.BeginInvoke(New Action(AddressOf Form.Close))
+            uiThread.Join(10000)
+        End If
+        RemoveHandler Application.ThreadException, AddressOf OnError
+        If uiThread.IsAlive Then Throw New TimeoutException("the form did not close")
+        If errors.Count > 0 Then Throw New AggregateException(errors)
+    End Sub
+End Class
