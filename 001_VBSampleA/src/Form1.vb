@@ -80,8 +80,8 @@ Friend Class Form1
         TempS = Nmc_ReadReg0(gUnitNo, IC_A)
         TempS = TempS And 16
 
-        ' The label shows an error only on a tick where bit 4 changed, in either direction.
-        If LastStatus <> TempS Then
+        ' The label shows an error while bit 4 (the X axis error) is set.
+        If TempS <> 0 Then
             LABEL_X_STATUS.Text = "エラー発生"
         Else
             LABEL_X_STATUS.Text = "エラー無し"

@@ -42,22 +42,28 @@ Public NotInheritable Class FormRunner(Of T As Form)
         Return DirectCast(Form.Invoke(func), R)
     End Function
 
-    ''' <summary>Clicks a button without waiting, for a click that may open a message box.</summary>
+    ''' <summary>Clicks a button without waiting, for a click that opens a message box.</summary>
     Public Sub ClickLater(ByVal button As Button)
         Form.BeginInvoke(New Action(AddressOf button.PerformClick))
     End Sub
 
-    ''' <summary>Waits for the message box that the form shows, closes it and returns its text.</summary>
+    ''' <summary>Waits for the message box that the form shows and returns its text.</summary>
+    Public Function MessageBoxText() As String
+        WaitUntil(Function() MessageBox() IsNot Nothing)
+        Return CStr(MessageBox().GetType().GetField("msgbox_text", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(MessageBox()))
+    End Function
+
+    ''' <summary>Closes the message box that the form shows and returns its text.</summary>
     Public Function CloseMessageBox() As String
-        Dim box As Form = Nothing
-        WaitUntil(Function()
-                      box = Application.OpenForms.Cast(Of Form)().FirstOrDefault(Function(f) f.GetType().Name = "MessageBoxForm")
-                      Return box IsNot Nothing AndAlso box.Visible
-                  End Function)
-        Dim text = CStr(box.GetType().GetField("msgbox_text", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(box))
+        Dim text = MessageBoxText()
+        Dim box = MessageBox()
         box.Invoke(New Action(AddressOf box.Close))
-        WaitUntil(Function() Not box.Visible)
+        WaitUntil(Function() MessageBox() Is Nothing)
         Return text
+    End Function
+
+    Private Shared Function MessageBox() As Form
+        Return Application.OpenForms.Cast(Of Form)().FirstOrDefault(Function(f) f.GetType().Name = "MessageBoxForm" AndAlso f.Visible)
     End Function
 
     Public Shared Sub WaitUntil(ByVal condition As Func(Of Boolean), Optional ByVal seconds As Integer = 10)
@@ -68,7 +74,28 @@ Public NotInheritable Class FormRunner(Of T As Form)
         Loop
     End Sub
 
-    ''' <summary>Closes the form as the window's close box does and waits for the start to end.</summary>
+    ''' <summary>
+    ''' Runs this test program as a child process for a job that ends the process through End, and
+    ''' returns its exit code and what it wrote.
+    ''' </summary>
+    Public Shared Function RunChild(ByVal job As String) As Tuple(Of Integer, String)
+        Dim info As New Diagnostics.ProcessStartInfo("mono", """" & Assembly.GetExecutingAssembly().Location & """ " & job)
+        info.UseShellExecute = False
+        info.RedirectStandardOutput = True
+        Using child = Diagnostics.Process.Start(info)
+            Dim output = child.StandardOutput.ReadToEndAsync()
+            If Not child.WaitForExit(30000) Then
+                child.Kill()
+                Throw New TimeoutException("the child process did not end")
+            End If
+            Return Tuple.Create(child.ExitCode, output.Result)
+        End Using
+    End Function
+
+    ''' <summary>
+    ''' Closes the form as the window's close box does, waits for the start to end and reports any
+    ''' error that the form's handlers raised.
+    ''' </summary>
     Public Sub Dispose() Implements IDisposable.Dispose
         If uiThread.IsAlive Then
             Form.BeginInvoke(New Action(AddressOf Form.Close))

@@ -2,8 +2,16 @@
  * Stand-in for the board's native library MR540_DLL.dll, for machines without the board.
  * It keeps each unit's registers and counters in memory and answers the calls that the
  * programs make, with the signatures and structure layouts of MR540_DLL.vb.
+ *
+ * A drive moves an axis's logical position (LP) at speed x 8,000,000 / range pulses a second,
+ * worked out from the clock at each read. MR540_STUB_LIMITS="plus,minus", read at
+ * Nmc_Initialize, sets limit switch positions in pulses for every axis: a drive that reaches one
+ * stops there with the axis's error bit set in RR0, until the next drive command on that axis.
  */
+#include <stdio.h>
+#include <stdlib.h>
 #include <string.h>
+#include <time.h>
 
 #define UNITS 16
 #define ICS 2
@@ -28,11 +36,14 @@ typedef struct {
     int wr1, wr2, wr3, accofst, range, jerk, acc, dec, startspd, speed, compp, compm;
     double pulse;
     int lp, ep;
-} Axis;
+    /* A drive: it started at lp0 at time t0 and goes dist pulses in direction dir. */
+    int driving, dir, lp0, to_limit, error;
+    double t0, dist;
+} AxisState;
 
 typedef struct {
     int wr4, wr5;
-    Axis ax[AXES];
+    AxisState ax[AXES];
 } Ic;
 
 typedef struct {
@@ -42,6 +53,56 @@ typedef struct {
 
 static int initialised;
 static Unit units[UNITS];
+static int limits_set, limit_plus, limit_minus;
+
+static double now(void)
+{
+    struct timespec ts;
+    clock_gettime(CLOCK_MONOTONIC, &ts);
+    return ts.tv_sec + ts.tv_nsec / 1e9;
+}
+
+/* The board's rule: speed x 8,000,000 / range pulses a second. */
+static double pulse_rate(int speed, int range)
+{
+    return range > 0 ? speed * 8000000.0 / range : 0;
+}
+
+/* Brings a drive's LP up to the clock, and ends the drive after its distance. */
+static void update_drive(AxisState *a)
+{
+    if (!a->driving)
+        return;
+    double moved = (now() - a->t0) * pulse_rate(a->speed, a->range);
+    if (moved >= a->dist) {
+        moved = a->dist;
+        a->driving = 0;
+        a->error = a->to_limit;
+    }
+    a->lp = a->lp0 + a->dir * (int)moved;
+}
+
+static void start_drive(AxisState *a, int dir)
+{
+    update_drive(a);
+    a->driving = 1;
+    a->dir = dir;
+    a->lp0 = a->lp;
+    a->t0 = now();
+    a->dist = a->pulse;
+    a->error = 0;
+    a->to_limit = 0;
+    if (limits_set) {
+        double room = dir > 0 ? (double)limit_plus - a->lp : (double)a->lp - limit_minus;
+        if (room < 0)
+            room = 0;
+        if (room <= a->dist) {
+            a->dist = room;
+            a->to_limit = 1;
+        }
+    }
+    update_drive(a);
+}
 
 static Unit *unit_of(int No)
 {
@@ -62,6 +123,8 @@ int Nmc_Initialize(int InterfaceType)
     if (initialised)
         return NCI_ALREADY_INIT;
     memset(units, 0, sizeof units);
+    const char *limits = getenv("MR540_STUB_LIMITS");
+    limits_set = limits && sscanf(limits, "%d,%d", &limit_plus, &limit_minus) == 2;
     initialised = 1;
     return 0;
 }
@@ -142,11 +205,32 @@ int Nmc_WriteReg5(int No, int IcNo, int wdata)
     return 0;
 }
 
+void Nmc_Command(int No, int IcNo, int Axis, int cmd)
+{
+    Ic *ic = ic_of(No, IcNo);
+    for (int n = 0; ic && n < AXES; n++) {
+        if (!(Axis >> n & 1))
+            continue;
+        AxisState *a = &ic->ax[n];
+        if (cmd == 0x20 || cmd == 0x21) {
+            start_drive(a, cmd == 0x20 ? 1 : -1);
+        } else if (cmd == 0x26 || cmd == 0x27) {
+            update_drive(a);
+            a->driving = 0;
+        }
+    }
+}
+
+/* RR0: bit n while axis n drives, bit 4 + n while axis n has an error. */
 int Nmc_ReadReg0(int No, int IcNo)
 {
-    (void)No;
-    (void)IcNo;
-    return 0;
+    Ic *ic = ic_of(No, IcNo);
+    int rr0 = 0;
+    for (int n = 0; ic && n < AXES; n++) {
+        update_drive(&ic->ax[n]);
+        rr0 |= ic->ax[n].driving << n | ic->ax[n].error << (4 + n);
+    }
+    return rr0;
 }
 
 static int axis_index(int Axis)
@@ -161,7 +245,10 @@ int Nmc_ReadLp(int No, int IcNo, int Axis)
 {
     Ic *ic = ic_of(No, IcNo);
     int n = axis_index(Axis);
-    return (ic && n >= 0) ? ic->ax[n].lp : 0;
+    if (!ic || n < 0)
+        return 0;
+    update_drive(&ic->ax[n]);
+    return ic->ax[n].lp;
 }
 
 int Nmc_StsRead_Ip(int No, int IcNo, IP_EXEC_STATUS *pStatus)
@@ -173,6 +260,7 @@ int Nmc_StsRead_Ip(int No, int IcNo, IP_EXEC_STATUS *pStatus)
     if (!ic)
         return NCI_NOT_OPEN;
     for (int n = 0; n < AXES; n++) {
+        update_drive(&ic->ax[n]);
         pStatus->Ax[n].Lp = ic->ax[n].lp;
         pStatus->Ax[n].Ep = ic->ax[n].ep;
     }
