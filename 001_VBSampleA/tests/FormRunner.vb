@@ -11,6 +11,7 @@ Public NotInheritable Class FormRunner(Of T As Form)
 
     Private ReadOnly uiThread As Thread
     Private ReadOnly errors As New List(Of Exception)
+    Private click As IAsyncResult
     Public ReadOnly Form As T
 
     Public Sub New(ByVal start As ThreadStart)
@@ -44,7 +45,7 @@ Public NotInheritable Class FormRunner(Of T As Form)
 
     ''' <summary>Clicks a button without waiting, for a click that opens a message box.</summary>
     Public Sub ClickLater(ByVal button As Button)
-        Form.BeginInvoke(New Action(AddressOf button.PerformClick))
+        click = Form.BeginInvoke(New Action(AddressOf button.PerformClick))
     End Sub
 
     ''' <summary>Waits for the message box that the form shows and returns its text.</summary>
@@ -53,12 +54,15 @@ Public NotInheritable Class FormRunner(Of T As Form)
         Return CStr(MessageBox().GetType().GetField("msgbox_text", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(MessageBox()))
     End Function
 
-    ''' <summary>Closes the message box that the form shows and returns its text.</summary>
+    ''' <summary>
+    ''' Closes the message box that the form shows, waits for the click that showed it to end and
+    ''' returns the box's text.
+    ''' </summary>
     Public Function CloseMessageBox() As String
         Dim text = MessageBoxText()
         Dim box = MessageBox()
         box.Invoke(New Action(AddressOf box.Close))
-        WaitUntil(Function() MessageBox() Is Nothing)
+        WaitUntil(Function() MessageBox() Is Nothing AndAlso click.IsCompleted)
         Return text
     End Function
 
@@ -82,8 +86,10 @@ Public NotInheritable Class FormRunner(Of T As Form)
         Dim info As New Diagnostics.ProcessStartInfo("mono", """" & Assembly.GetExecutingAssembly().Location & """ " & job)
         info.UseShellExecute = False
         info.RedirectStandardOutput = True
+        info.RedirectStandardError = True
         Using child = Diagnostics.Process.Start(info)
             Dim output = child.StandardOutput.ReadToEndAsync()
+            child.StandardError.ReadToEndAsync()
             If Not child.WaitForExit(30000) Then
                 child.Kill()
                 Throw New TimeoutException("the child process did not end")

@@ -352,11 +352,10 @@ Friend Class Form1
 
         'RR0の値を取得
         Rr0 = Nmc_ReadReg0(gUnitNo, 0)
-        ' Bit 15 is forced on before display, so the leftmost mark always shows ● whatever the
-        ' register holds.
+        ' The label shows the register's own 16 bits.
         If Rr0 <> tmp1 Then
             'RR0を２進数に変換
-            Tmp1Str = ChgStrFromInt(Rr0 Or &H8000)
+            Tmp1Str = ChgStrFromInt(Rr0)
 
             LABEL_RR0.Text = Tmp1Str
             tmp1 = Rr0
