@@ -291,7 +291,10 @@ namespace GetVersion {
                 try {
                     // The listening port depends on the board number, so board 3 listens on 10003.
                     listener = new TcpListener(IPAddress.Any, portNumber + cmbBordNumber.SelectedIndex);
-                    listener.AllowNatTraversal(true);
+                    try {
+                        listener.AllowNatTraversal(true);
+                    } catch (SocketException) {
+                    }
                     listener.Start();
                     svrthread = new Thread(ServerThread);
                     svrthread.Start();
