@@ -20,7 +20,8 @@ Public NotInheritable Class FormRunner(Of T As Form)
         uiThread.SetApartmentState(ApartmentState.STA)
         uiThread.IsBackground = True
         uiThread.Start()
-        WaitUntil(Function() FindForm() IsNot Nothing AndAlso FindForm().IsHandleCreated)
+        ' A first start on a new machine may wait for Mono to build its font cache.
+        WaitUntil(Function() FindForm() IsNot Nothing AndAlso FindForm().IsHandleCreated, 120)
         Form = FindForm()
         ' The message loop takes this call once Load has run.
         Form.Invoke(New MethodInvoker(Sub() Return))

@@ -21,7 +21,8 @@ namespace GetVersion.Tests {
             uiThread.SetApartmentState(ApartmentState.STA);
             uiThread.IsBackground = true;
             uiThread.Start();
-            WaitUntil(() => FindForm() != null && FindForm().IsHandleCreated);
+            // A first start on a new machine may wait for Mono to build its font cache.
+            WaitUntil(() => FindForm() != null && FindForm().IsHandleCreated, 120);
             Form = FindForm();
             // The message loop takes this call once Load has run.
             Form.Invoke(new MethodInvoker(() => { }));
