@@ -16,14 +16,10 @@ Public Class Form1Tests
                   End Sub)
     End Sub
 
-    Private Shared Sub WaitForText(ByVal runner As FormRunner(Of Form1), ByVal label As Label, ByVal text As String)
-        FormRunner(Of Form1).WaitUntil(Function() runner.Ui(Function() label.Text) = text)
-    End Sub
-
     <Fact>
     Public Sub StartShowsTheBoardAndClosingReleasesTheDll()
         Using runner = Start()
-            Assert.EndsWith("[ ボード 0 ]", runner.Ui(Function() runner.Form.Text))
+            Assert.EndsWith("[ ボード 0 ]", runner.TextOf(runner.Form))
         End Using
         Assert.Equal(CInt(NCI_NOT_INIT), Nmc_Finalize())
     End Sub
@@ -32,9 +28,9 @@ Public Class Form1Tests
     Public Sub PlusAndMinusDrivesMoveTheLogicalPositionByThePulseCount()
         Using runner = Start()
             Drive(runner, "1234", runner.Form.CMD_DRV_PLS)
-            WaitForText(runner, runner.Form.LABEL_X_LP, "1234")
+            runner.WaitForText(runner.Form.LABEL_X_LP, "1234")
             Drive(runner, "500", runner.Form.CMD_DRV_MNS)
-            WaitForText(runner, runner.Form.LABEL_X_LP, "734")
+            runner.WaitForText(runner.Form.LABEL_X_LP, "734")
         End Using
     End Sub
 
@@ -48,7 +44,7 @@ Public Class Form1Tests
             runner.ClickLater(runner.Form.CMD_DRV_MNS)
             Assert.Equal("出力パルス数が範囲外です。", runner.CloseMessageBox())
             Thread.Sleep(300)
-            Assert.Equal("0", runner.Ui(Function() runner.Form.LABEL_X_LP.Text))
+            Assert.Equal("0", runner.TextOf(runner.Form.LABEL_X_LP))
         End Using
     End Sub
 
@@ -56,12 +52,12 @@ Public Class Form1Tests
     Public Sub StopEndsADriveShortOfItsTarget()
         Using runner = Start()
             Drive(runner, "1000000", runner.Form.CMD_DRV_PLS)
-            FormRunner(Of Form1).WaitUntil(Function() runner.Ui(Function() runner.Form.LABEL_X_LP.Text) <> "0")
+            FormRunner(Of Form1).WaitUntil(Function() runner.TextOf(runner.Form.LABEL_X_LP) <> "0")
             runner.Ui(Sub() runner.Form.CMD_STOP.PerformClick())
             Thread.Sleep(300)
-            Dim stoppedAt = runner.Ui(Function() runner.Form.LABEL_X_LP.Text)
+            Dim stoppedAt = runner.TextOf(runner.Form.LABEL_X_LP)
             Thread.Sleep(300)
-            Assert.Equal(stoppedAt, runner.Ui(Function() runner.Form.LABEL_X_LP.Text))
+            Assert.Equal(stoppedAt, runner.TextOf(runner.Form.LABEL_X_LP))
             Assert.InRange(CInt(stoppedAt), 1, 999999)
         End Using
     End Sub
@@ -72,13 +68,13 @@ Public Class Form1Tests
         Try
             Using runner = Start()
                 Drive(runner, "3000", runner.Form.CMD_DRV_PLS)
-                WaitForText(runner, runner.Form.LABEL_X_LP, "2000")
-                WaitForText(runner, runner.Form.LABEL_X_STATUS, "エラー発生")
+                runner.WaitForText(runner.Form.LABEL_X_LP, "2000")
+                runner.WaitForText(runner.Form.LABEL_X_STATUS, "エラー発生")
                 Thread.Sleep(500)
-                Assert.Equal("エラー発生", runner.Ui(Function() runner.Form.LABEL_X_STATUS.Text))
+                Assert.Equal("エラー発生", runner.TextOf(runner.Form.LABEL_X_STATUS))
                 Drive(runner, "500", runner.Form.CMD_DRV_MNS)
-                WaitForText(runner, runner.Form.LABEL_X_LP, "1500")
-                WaitForText(runner, runner.Form.LABEL_X_STATUS, "エラー無し")
+                runner.WaitForText(runner.Form.LABEL_X_LP, "1500")
+                runner.WaitForText(runner.Form.LABEL_X_STATUS, "エラー無し")
             End Using
         Finally
             Environment.SetEnvironmentVariable("MR540_STUB_LIMITS", Nothing)

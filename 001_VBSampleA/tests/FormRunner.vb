@@ -44,6 +44,14 @@ Public NotInheritable Class FormRunner(Of T As Form)
         Return DirectCast(Form.Invoke(func), R)
     End Function
 
+    Public Function TextOf(ByVal control As Control) As String
+        Return Ui(Function() control.Text)
+    End Function
+
+    Public Sub WaitForText(ByVal control As Control, ByVal text As String)
+        WaitUntil(Function() TextOf(control) = text)
+    End Sub
+
     ''' <summary>Clicks a button without waiting, for a click that opens a message box.</summary>
     Public Sub ClickLater(ByVal button As Button)
         click = Form.BeginInvoke(New Action(AddressOf button.PerformClick))

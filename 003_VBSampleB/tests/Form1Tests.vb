@@ -13,14 +13,6 @@ Public Class Form1Tests
         Return New FormRunner(Of Form1)(AddressOf Form1.Main)
     End Function
 
-    Private Shared Function Text(ByVal runner As FormRunner(Of Form1), ByVal control As Control) As String
-        Return runner.Ui(Function() control.Text)
-    End Function
-
-    Private Shared Sub WaitForText(ByVal runner As FormRunner(Of Form1), ByVal control As Control, ByVal value As String)
-        FormRunner(Of Form1).WaitUntil(Function() Text(runner, control) = value)
-    End Sub
-
     ''' <summary>Presses データ転送 for a data number and returns the message shown.</summary>
     Private Shared Function Send(ByVal runner As FormRunner(Of Form1), ByVal dataNo As String) As String
         runner.Ui(Sub() runner.Form.TEXT_SENDNO.Text = dataNo)
@@ -35,14 +27,14 @@ Public Class Form1Tests
     ''' <summary>Presses 連続補間開始 and waits until the run shows status 1.</summary>
     Private Shared Sub Run(ByVal runner As FormRunner(Of Form1))
         runner.Ui(Sub() runner.Form.CMD_IPEXE.PerformClick())
-        WaitForText(runner, runner.Form.LABEL_IPSTATUS, "1")
+        runner.WaitForText(runner.Form.LABEL_IPSTATUS, "1")
     End Sub
 
     <Fact>
     Public Sub StartShowsTheUnitWithDeleteRunAndStopDisabledAndClosingReleasesTheDll()
         Using runner = Start()
             Dim f = runner.Form
-            Assert.EndsWith("[ ユニット 0 ]", Text(runner, f))
+            Assert.EndsWith("[ ユニット 0 ]", runner.TextOf(f))
             Assert.Equal({False, False, False}, Enabled(runner, f.CMD_DEL, f.CMD_IPEXE, f.CMD_IPSTOP))
         End Using
         Assert.Equal(CInt(NCI_NOT_INIT), Nmc_Finalize())
@@ -97,19 +89,19 @@ Public Class Form1Tests
             Send(runner, "1")
             Run(runner)
             Assert.Equal({False, False, False, True}, Enabled(runner, f.CMD_IPEXE, f.CMD_SEND, f.CMD_DEL, f.CMD_IPSTOP))
-            Assert.Equal("○○○○○○○●　○○○○○○●●", Text(runner, f.LABEL_RR0))
+            Assert.Equal("○○○○○○○●　○○○○○○●●", runner.TextOf(f.LABEL_RR0))
             ' X LP, Y LP, segment number and X speed, as the timer shows them during the run.
             Dim seen As New List(Of String())
             FormRunner(Of Form1).WaitUntil(Function()
                                                seen.Add(runner.Ui(Function() {f.LABEL_IP_X_LP.Text, f.LABEL_IP_Y_LP.Text, f.LABEL_SEGNO.Text, f.LABEL_IP_X_SPD.Text}))
-                                               Return Text(runner, f.LABEL_IPSTATUS) = "0"
+                                               Return runner.TextOf(f.LABEL_IPSTATUS) = "0"
                                            End Function)
             Assert.Contains(seen, Function(s) s(0) <> "0" AndAlso s(1) <> "0")
             Assert.Contains(seen, Function(s) s(2) = "1" AndAlso s(3) = "1000")
             Assert.Contains(seen, Function(s) s(2) = "8")
             Assert.Equal({"0", "0"}, runner.Ui(Function() {f.LABEL_IP_X_LP.Text, f.LABEL_IP_Y_LP.Text}))
             Assert.Equal({True, True, True, False}, Enabled(runner, f.CMD_IPEXE, f.CMD_SEND, f.CMD_DEL, f.CMD_IPSTOP))
-            Assert.Equal(Idle, Text(runner, f.LABEL_RR0))
+            Assert.Equal(Idle, runner.TextOf(f.LABEL_RR0))
         End Using
     End Sub
 
@@ -119,13 +111,13 @@ Public Class Form1Tests
             Dim f = runner.Form
             Send(runner, "1")
             Run(runner)
-            FormRunner(Of Form1).WaitUntil(Function() Text(runner, f.LABEL_IP_X_LP) <> "0")
+            FormRunner(Of Form1).WaitUntil(Function() runner.TextOf(f.LABEL_IP_X_LP) <> "0")
             runner.Ui(Sub() f.CMD_IPSTOP.PerformClick())
-            WaitForText(runner, f.LABEL_IPSTATUS, "0")
-            Dim stoppedAt = Text(runner, f.LABEL_IP_X_LP)
+            runner.WaitForText(f.LABEL_IPSTATUS, "0")
+            Dim stoppedAt = runner.TextOf(f.LABEL_IP_X_LP)
             Thread.Sleep(300)
-            Assert.NotEqual("0", Text(runner, f.LABEL_IP_X_LP))
-            Assert.Equal(stoppedAt, Text(runner, f.LABEL_IP_X_LP))
+            Assert.NotEqual("0", runner.TextOf(f.LABEL_IP_X_LP))
+            Assert.Equal(stoppedAt, runner.TextOf(f.LABEL_IP_X_LP))
             Assert.Equal({True, False}, Enabled(runner, f.CMD_IPEXE, f.CMD_IPSTOP))
         End Using
     End Sub

@@ -158,6 +158,12 @@ static double sweep(double ax, double ay, double bx, double by, int dir)
     return a;
 }
 
+static void end_ip(IpRun *r)
+{
+    free(r->seg);
+    memset(r, 0, sizeof *r);
+}
+
 /* Brings a run's LPs up to the clock, and ends the run after its last segment. */
 static void update_ip(Ic *ic)
 {
@@ -200,15 +206,13 @@ static void update_ip(Ic *ic)
     }
     ic->ax[r->ax1].lp = x;
     ic->ax[r->ax2].lp = y;
-    free(r->seg);
-    memset(r, 0, sizeof *r);
+    end_ip(r);
 }
 
 static void stop_ip(Ic *ic)
 {
     update_ip(ic);
-    free(ic->ip.seg);
-    memset(&ic->ip, 0, sizeof ic->ip);
+    end_ip(&ic->ip);
 }
 
 int Nmc_Initialize(int InterfaceType)
