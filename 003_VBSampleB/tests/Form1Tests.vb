@@ -5,8 +5,6 @@ Imports Xunit
 
 Public Class Form1Tests
 
-    Private Const Idle As String = "○○○○○○○○　○○○○○○○○"
-
     ''' <summary>Starts the program from the folder of its exe, where its data file lies.</summary>
     Private Shared Function Start() As FormRunner(Of Form1)
         Environment.CurrentDirectory = AppDomain.CurrentDomain.BaseDirectory
@@ -101,7 +99,7 @@ Public Class Form1Tests
             Assert.Contains(seen, Function(s) s(2) = "8")
             Assert.Equal({"0", "0"}, runner.Ui(Function() {f.LABEL_IP_X_LP.Text, f.LABEL_IP_Y_LP.Text}))
             Assert.Equal({True, True, True, False}, Enabled(runner, f.CMD_IPEXE, f.CMD_SEND, f.CMD_DEL, f.CMD_IPSTOP))
-            Assert.Equal(Idle, runner.TextOf(f.LABEL_RR0))
+            Assert.Equal("○○○○○○○○　○○○○○○○○", runner.TextOf(f.LABEL_RR0))
         End Using
     End Sub
 
