@@ -66,6 +66,8 @@ Friend Class Form1
             Me.Text = Me.Text & "　　[ ボード " & gUnitNo & " ]"
             Timer1.Enabled = True
         Else
+            ' End skips FormClosed, so the initialized library is released here first.
+            Call Nmc_Finalize()
             End
         End If
 
