@@ -33,6 +33,7 @@ namespace GetVersion {
         /// </summary>
         public int comPhase;
         public int comPortCount;
+        private DateTime comTimeout;
         public int portNumber = 10000;
         public int rcvDataCount;
         public Byte[] udpData = new byte[9];
@@ -252,7 +253,7 @@ namespace GetVersion {
             // LAN通信可能かのチェックの初回処理
             if (netPhase == 0) {
                 for (int i = 0; i < Dns.GetHostEntry(Dns.GetHostName()).AddressList.Length; i++) {
-                    if (Dns.GetHostEntry(Dns.GetHostName()).AddressList[i].IsIPv6LinkLocal == false) {
+                    if (Dns.GetHostEntry(Dns.GetHostName()).AddressList[i].AddressFamily == AddressFamily.InterNetwork) {
                         // ブロードキャスト
                         try {
                             Byte[] ip = Dns.GetHostEntry(Dns.GetHostName()).AddressList[i].GetAddressBytes();
@@ -260,8 +261,8 @@ namespace GetVersion {
                             udpData[1] = 0x4d;
                             udpData[2] = 0x44;
                             udpData[3] = 0x20;
-                            // Bytes 4 to 7 carry this host's address. Byte 8 gets the board number
-                            // before every send.
+                            // Bytes 4 to 7 carry this host's IPv4 address. Byte 8 gets the board
+                            // number before every send.
                             udpData[4] = ip[0];
                             udpData[5] = ip[1];
                             udpData[6] = ip[2];
@@ -366,6 +367,9 @@ namespace GetVersion {
                     if ( (comPhase == 1) || (comPhase == 3) ) {
                         serialPort.Write(sndData, 0, 10);
                         comPhase++;
+                        // A device that has not answered 10 seconds after the request is given
+                        // up like a failed converter.
+                        comTimeout = DateTime.Now.AddSeconds(10);
                     }
                     else {
                         stream.Write(sndData, 0, 10);
@@ -393,13 +397,16 @@ namespace GetVersion {
             else if ((netPhase == 5) || (comPhase == 2) || (comPhase == 4)) {
                 try {
                     if ((comPhase == 2) || (comPhase == 4)) {
-                        Int32 size = serialPort.BytesToRead;
-                        serialPort.Read(rcvData, rcvDataCount, size);
-                        rcvDataCount += size;
-                        if (comPhase == 4) {
-                            serialPort.Close();
-                            comPhase = 0;
+                        if (DateTime.Now > comTimeout) {
+                            throw new TimeoutException();
                         }
+                        Int32 size = serialPort.BytesToRead;
+                        // Under Mono a read of nothing waits for the next byte, so only what has
+                        // arrived is read.
+                        if (size > 0) {
+                            serialPort.Read(rcvData, rcvDataCount, size);
+                        }
+                        rcvDataCount += size;
                     }
                     else {
                         while (stream.DataAvailable == true) {
@@ -429,6 +436,10 @@ namespace GetVersion {
                                     rcvDataCount = 0;
                                     if (netPhase == 5) {
                                         netPhase++;
+                                    }
+                                    if (comPhase == 4) {
+                                        serialPort.Close();
+                                        comPhase = 0;
                                     }
                                     timerView.Enabled = false;
                                     break;

@@ -53,6 +53,8 @@ namespace GetVersion.Tests {
 
         private void Stop(Process board) {
             Process.Start("kill", "-TERM " + board.Id).WaitForExit();
+            // A board that a test has paused takes the signal once it runs again.
+            Process.Start("kill", "-CONT " + board.Id).WaitForExit();
             board.WaitForExit(5000);
             boards.Remove(board);
         }
@@ -61,11 +63,11 @@ namespace GetVersion.Tests {
             return (T)runner.Form.Controls.Find(name, true).Single();
         }
 
-        /// <summary>Presses 読み出し and returns the version that the box shows.</summary>
-        private static string Read(FormRunner runner) {
+        /// <summary>Presses 読み出し and returns the version that the box shows within the given seconds.</summary>
+        private static string Read(FormRunner runner, int seconds = 10) {
             var label = Control<Label>(runner, "lblGetVersion");
             runner.Ui(() => Control<Button>(runner, "btnGetVersion").PerformClick());
-            FormRunner.WaitUntil(() => runner.Ui(() => label.Text) != "");
+            FormRunner.WaitUntil(() => runner.Ui(() => label.Text) != "", seconds);
             return runner.Ui(() => label.Text);
         }
 
@@ -101,11 +103,16 @@ namespace GetVersion.Tests {
         }
 
         [Fact]
-        public void SerialReadTakesNoLanStep() {
-            StartBoard("0", "3", "4", "5", "6", "COM5");
+        public void SerialReadTakesNoLanStepAndWaitsForASlowReply() {
+            Process board = StartBoard("0", "3", "4", "5", "6", "COM5");
             using (var runner = new FormRunner()) {
                 Assert.Equal("3.4.5.6", Read(runner));
                 Assert.Equal(0, runner.Form.netPhase);
+                Stop(board);
+                Environment.SetEnvironmentVariable("BOARD_REPLY_MS", "200");
+                StartBoard("0", "4", "5", "6", "7", "COM5");
+                Environment.SetEnvironmentVariable("BOARD_REPLY_MS", null);
+                Assert.Equal("4.5.6.7", Read(runner));
             }
         }
 
@@ -118,6 +125,16 @@ namespace GetVersion.Tests {
                 Stop(com6);
                 StartBoard("0", "7", "7", "7", "7");
                 Assert.Equal("7.7.7.7", Read(runner));
+            }
+        }
+
+        [Fact]
+        public void ConverterWhoseBoardDoesNotAnswerIsLeftForTheLan() {
+            Process silent = StartBoard("0", "9", "9", "9", "9", "COM5");
+            Process.Start("kill", "-STOP " + silent.Id).WaitForExit();
+            StartBoard("0", "7", "7", "7", "7");
+            using (var runner = new FormRunner()) {
+                Assert.Equal("7.7.7.7", Read(runner, 20));
             }
         }
 

@@ -13,7 +13,9 @@
  *
  * A request is 10 bytes: "CMD ", length 0x00 0x0a, code, 0x01, 0x00, 0x00. Code 0x03 gets the
  * board number and code 0x11 the version, after "CMD ", the length, the code, the two request
- * bytes that follow it and status 0x00. It writes each connection it takes to stdout.
+ * bytes that follow it and status 0x00. It writes each connection it takes to stdout. The
+ * environment variable BOARD_REPLY_MS makes each reply wait that many milliseconds, as a busy
+ * board does.
  */
 #define _GNU_SOURCE
 #include <arpa/inet.h>
@@ -31,6 +33,7 @@
 #define CONVERTER "NOVA electronics USB to RS232C Converter Virtual COM Port"
 
 static unsigned char number, version[4];
+static int reply_ms;
 static const char *port_name;
 static char device_line[128];
 static volatile sig_atomic_t stopping;
@@ -77,6 +80,7 @@ static void answer(Channel *c)
             n = 14;
         }
         if (n) {
+            usleep(reply_ms * 1000);
             reply[5] = (unsigned char)n;
             write_all(c->fd, reply, n);
         }
@@ -151,6 +155,7 @@ int main(int argc, char **argv)
     for (int i = 0; i < 4; i++)
         version[i] = (unsigned char)atoi(argv[2 + i]);
     port_name = argc > 6 ? argv[6] : NULL;
+    reply_ms = getenv("BOARD_REPLY_MS") ? atoi(getenv("BOARD_REPLY_MS")) : 0;
     setvbuf(stdout, NULL, _IOLBF, 0);
     signal(SIGINT, on_signal);
     signal(SIGTERM, on_signal);
