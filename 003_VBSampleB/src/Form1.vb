@@ -81,7 +81,7 @@ Friend Class Form1
 
     ''' <summary>
     ''' These three flags let FormClosed undo only the steps that succeeded. gExeFlg is set by a
-    ''' successful run and is never cleared in this form.
+    ''' successful run and cleared by a successful delete.
     ''' </summary>
     Private gUtOpenFlg As Boolean   '領域確保済フラグ
     Private gInitFlg As Boolean     'DLL初期化フラグ
@@ -126,7 +126,8 @@ Friend Class Form1
         If ExeRc = 0 Then
             MsgBox("データを削除しました。", vbInformation, "MR540/580 サンプル")
             ' The deleted number can no longer be run, so run, stop and delete are disabled until
-            ' a new transfer succeeds.
+            ' a new transfer succeeds, and the timer no longer enables them.
+            gExeFlg = False
             CMD_IPEXE.Enabled = False
             CMD_IPSTOP.Enabled = False
             CMD_DEL.Enabled = False
@@ -210,7 +211,8 @@ Friend Class Form1
 
         Const vbOKOnly As Integer = 0 ' OK ボタンだけを表示します。
 
-        DataNo = CInt(TEXT_SENDNO.Text)
+        ' Val yields 0 for empty or non-numeric text, which the range checks refuse.
+        DataNo = Val(TEXT_SENDNO.Text)
 
         ' 通し番号の範囲チェック
         If DataNo <= 0 Or DataNo > 65535 Then
@@ -218,7 +220,7 @@ Friend Class Form1
             End
         End If
 
-        Seg = CInt(TEXT_SENDSEGNO.Text)
+        Seg = Val(TEXT_SENDSEGNO.Text)
 
         ' 指定されたセグメント数の範囲チェック
         If Seg <= 0 Or Seg > 65535 Then
@@ -294,6 +296,8 @@ Friend Class Form1
             Timer1.Enabled = True
         Else
             ' 通信に失敗した場合はプログラムを終了する
+            ' End skips FormClosed, so the initialized library is released here first.
+            Call Nmc_Finalize()
             End
         End If
 
@@ -494,7 +498,14 @@ Friend Class Form1
         LineStr = ""
 
         'ファイルを開く
-        FileOpen(1, "2CIP_2ST+CCW.ini", OpenMode.Input)
+        Try
+            FileOpen(1, "2CIP_2ST+CCW.ini", OpenMode.Input)
+        Catch
+            FileReadErrMsg(OPEN_ERR)
+
+            ReadAndWrite2Cip = False
+            Exit Function
+        End Try
 
         'ファイルの末尾まで[IP_DATA]を検索
         Do While Not EOF(1)
@@ -686,7 +697,19 @@ Friend Class Form1
                 Exit Function
             End If
 
+            ' More than five parameters do not fit in Dat.
+            If UBound(DatStr) > 5 Then
+                FileReadErrMsg(PARAM_ERR)
+                ' ファイルを閉じる
+                FileClose(1)
+
+                ReadAndWrite2Cip = False
+                Exit Function
+            End If
+
             ' 残りのパラメータをコンマごとに分割する
+            ' Dat is emptied first, so a missing parameter is not taken from the previous line.
+            ReDim Dat(4)
             For i2 = 1 To UBound(DatStr)
                 ' DatStr(0) is the command, so the parameters shift down one. Dat(0) is speed,
                 ' Dat(1) and Dat(2) are the end point, and for arcs Dat(3) and Dat(4) are the

@@ -60,7 +60,10 @@ Public Class Form1Tests
             Tuple.Create(good.Replace("0003=CMD_IP_2ST", "0003=CMD_IP_3ST"), "コマンドが正しく記述されていません。ファイルの読み込みを中止します。"),
             Tuple.Create(good.Replace("0003=CMD_IP_2ST,1000,0", "0003=CMD_IP_2ST,1000,X"), "パラメータに数値以外のデータが記述されています。ファイルの読み込みを中止します。"),
             Tuple.Create(good.Substring(0, good.IndexOf("2CIP_0004")), "指定したセグメント数のデータがありません。ファイルの読み込みを中止します。"),
-            Tuple.Create(good.Replace("0003=CMD_IP_2ST,1000,0,1000", "0003=CMD_IP_2ST"), "データの記述が正しくありません。ファイルの読み込みを中止します。")}
+            Tuple.Create(good.Replace("0003=CMD_IP_2ST,1000,0,1000", "0003=CMD_IP_2ST"), "データの記述が正しくありません。ファイルの読み込みを中止します。"),
+            Tuple.Create(good.Replace("0003=CMD_IP_2ST,1000,0,1000", "0003=CMD_IP_2ST,1000,0"), "パラメータに数値以外のデータが記述されています。ファイルの読み込みを中止します。"),
+            Tuple.Create(good.Replace("0003=CMD_IP_2ST,1000,0,1000", "0003=CMD_IP_2ST,1000,0,1000,0,0,0"), "パラメータに数値以外のデータが記述されています。ファイルの読み込みを中止します。"),
+            Tuple.Create(CStr(Nothing), "ファイルのオープンに失敗しました。")}
         Using runner = Start()
             Dim f = runner.Form
             Dim folder = Directory.CreateDirectory(Path.Combine(Path.GetTempPath(), Path.GetRandomFileName())).FullName
@@ -69,7 +72,11 @@ Public Class Form1Tests
                 For Each c In cases
                     File.WriteAllText(Path.Combine(folder, "2CIP_2ST+CCW.ini"), good)
                     Assert.Equal("転送が終了しました。", Send(runner, "3"))
-                    File.WriteAllText(Path.Combine(folder, "2CIP_2ST+CCW.ini"), c.Item1)
+                    If c.Item1 Is Nothing Then
+                        File.Delete(Path.Combine(folder, "2CIP_2ST+CCW.ini"))
+                    Else
+                        File.WriteAllText(Path.Combine(folder, "2CIP_2ST+CCW.ini"), c.Item1)
+                    End If
                     Assert.Equal(c.Item2, Send(runner, "3"))
                     Assert.Equal({False, False}, Enabled(runner, f.CMD_DEL, f.CMD_IPEXE))
                 Next
@@ -121,34 +128,37 @@ Public Class Form1Tests
     End Sub
 
     <Fact>
-    Public Sub DeleteRemovesTheDataAndFailsWhenThereIsNone()
+    Public Sub DeleteRemovesTheDataAndLeavesRunAndDeleteDisabled()
         Using runner = Start()
             Dim f = runner.Form
             Send(runner, "4")
             runner.ClickLater(f.CMD_DEL)
             Assert.Equal("データを削除しました。", runner.CloseMessageBox())
             Assert.Equal({False, False, False}, Enabled(runner, f.CMD_DEL, f.CMD_IPEXE, f.CMD_IPSTOP))
-            ' After a run the timer enables 削除 again, for a number that may hold no data.
+            ' Also after a run, whose end the timer follows.
             Send(runner, "4")
             Run(runner)
             runner.Ui(Sub() f.CMD_IPSTOP.PerformClick())
             FormRunner(Of Form1).WaitUntil(Function() runner.Ui(Function() f.CMD_DEL.Enabled))
             runner.ClickLater(f.CMD_DEL)
             Assert.Equal("データを削除しました。", runner.CloseMessageBox())
-            FormRunner(Of Form1).WaitUntil(Function() runner.Ui(Function() f.CMD_DEL.Enabled))
-            runner.ClickLater(f.CMD_DEL)
-            Assert.Equal("エラー発生!データ削除に失敗しました。", runner.CloseMessageBox())
+            Thread.Sleep(300)
+            Assert.Equal({False, False, False}, Enabled(runner, f.CMD_DEL, f.CMD_IPEXE, f.CMD_IPSTOP))
+            ' Nothing is left under the number.
+            Assert.NotEqual(0, Nmc_DeleteEEPROM(0, 4))
         End Using
     End Sub
 
     <Fact>
-    Public Sub OutOfRangeDataNumberOrSegmentCountEndsTheProgram()
-        Dim number = FormRunner(Of Form1).RunChild("data-number 0")
-        Assert.NotEqual(ChildProgram.NotEnded, number.Item1)
-        Assert.Equal("エラー発生!データ番号が範囲外です。", number.Item2.Trim())
-        Dim segments = FormRunner(Of Form1).RunChild("segments 65536")
-        Assert.NotEqual(ChildProgram.NotEnded, segments.Item1)
-        Assert.Equal("エラー発生!セグメント数が範囲外です。", segments.Item2.Trim())
+    Public Sub OutOfRangeOrNonNumericDataNumberOrSegmentCountEndsTheProgram()
+        For Each c In {Tuple.Create("data-number 0", "エラー発生!データ番号が範囲外です。"),
+                       Tuple.Create("data-number abc", "エラー発生!データ番号が範囲外です。"),
+                       Tuple.Create("segments 65536", "エラー発生!セグメント数が範囲外です。"),
+                       Tuple.Create("segments x", "エラー発生!セグメント数が範囲外です。")}
+            Dim result = FormRunner(Of Form1).RunChild(c.Item1)
+            Assert.NotEqual(ChildProgram.NotEnded, result.Item1)
+            Assert.Equal(c.Item2, result.Item2.Trim())
+        Next
     End Sub
 
 End Class
