@@ -18,10 +18,10 @@ Friend Class Form1
             Exit Sub
         End If
 
-        ' The pulse count is written before the drive command, and 1 is the axis mask.
-        Call Nmc_Pulse_VB(gUnitNo, IC_A, 1, PulseVol)
+        ' The pulse count is written before the drive command.
+        Call Nmc_Pulse_VB(gUnitNo, IC_A, AXIS_X, PulseVol)
 
-        Call Nmc_Command(gUnitNo, IC_A, 1, 32)
+        Call Nmc_Command(gUnitNo, IC_A, AXIS_X, CMD_F_DRV_P)
     End Sub
 
     Private Sub CMD_DRV_MNS_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles CMD_DRV_MNS.Click
@@ -34,15 +34,15 @@ Friend Class Form1
             Exit Sub
         End If
 
-        Call Nmc_Pulse_VB(gUnitNo, IC_A, 1, PulseVol)
+        Call Nmc_Pulse_VB(gUnitNo, IC_A, AXIS_X, PulseVol)
 
-        ' This handler differs from the + handler only in command 33.
-        Call Nmc_Command(gUnitNo, IC_A, 1, 33)
+        ' This handler differs from the + handler only in the command.
+        Call Nmc_Command(gUnitNo, IC_A, AXIS_X, CMD_F_DRV_M)
     End Sub
 
     Private Sub CMD_STOP_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles CMD_STOP.Click
 
-        Call Nmc_Command(gUnitNo, IC_A, 1, 39)
+        Call Nmc_Command(gUnitNo, IC_A, AXIS_X, CMD_STOP_SUDDEN)
     End Sub
 
     Private Sub Form1_Load(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles MyBase.Load
@@ -53,7 +53,7 @@ Friend Class Form1
         gInitFlg = False
 
         ' A True result is treated as failure, and End stops at once without running FormClosed.
-        If Nmc_Initialize(0) Then
+        If Nmc_Initialize(NCI_IFTYPE_USB) Then
             MsgBox("DLL初期化に失敗しました。アプリケーションを終了します。", MsgBoxStyle.Information, "MR540/580 サンプル")
             End
         Else
@@ -74,7 +74,6 @@ Friend Class Form1
     End Sub
 
     Private Sub Timer1_Tick(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles Timer1.Tick
-        Static LastStatus As Integer
         Static LastLpX As Integer
         Dim TempS As Integer
 
@@ -89,10 +88,8 @@ Friend Class Form1
             LABEL_X_STATUS.Text = "エラー無し"
         End If
 
-        LastStatus = TempS
-
         ' 論理位置ＬＰ読み取り
-        TempS = Nmc_ReadLp(gUnitNo, IC_A, 1)
+        TempS = Nmc_ReadLp(gUnitNo, IC_A, AXIS_X)
 
         If LastLpX <> TempS Then
             LABEL_X_LP.Text = TempS
@@ -103,8 +100,6 @@ Friend Class Form1
     End Sub
 
     Private Sub Form1_FormClosed(ByVal eventSender As System.Object, ByVal eventArgs As System.Windows.Forms.FormClosedEventArgs) Handles Me.FormClosed
-        Dim ret As Integer
-
         If gUtOpenFlg = True Then
             ' Polling stops before the unit is closed, so no tick reads a closed unit.
             Timer1.Enabled = False
@@ -113,14 +108,12 @@ Friend Class Form1
         End If
 
         If gInitFlg = True Then
-            ret = Nmc_Finalize()
+            Call Nmc_Finalize()
             gInitFlg = False
         End If
     End Sub
 
     Private Sub CMD_END_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles CMD_END.Click
-        Dim ret As Integer
-
         ' End skips FormClosed, so the same cleanup runs here first.
         If gUtOpenFlg = True Then
             Timer1.Enabled = False
@@ -129,7 +122,7 @@ Friend Class Form1
         End If
 
         If gInitFlg = True Then
-            ret = Nmc_Finalize()
+            Call Nmc_Finalize()
             gInitFlg = False
         End If
         End

@@ -24,8 +24,7 @@ Module Module1
             Return False
         End If
 
-        ' Each reset comes before the writes, so the settings apply to a freshly reset IC. Mask 15
-        ' sets bits 0 to 3 where the comments say all axes, while Form1 passes 1 for one axis.
+        ' Each reset comes before the writes, so the settings apply to a freshly reset IC.
         For i = 0 To gIcCnt - 1
             ' =====　ソフトリセット　=====
             Call Nmc_Reset(No, i)
@@ -34,13 +33,13 @@ Module Module1
             '　レジスタ初期化
             ' ======================
             ' レジスタ１　設定〈すべての軸〉
-            Call Nmc_WriteReg1(No, i, 15, 0)
+            Call Nmc_WriteReg1(No, i, AXIS_ALL, 0)
 
             ' レジスタ２　設定〈すべての軸〉
-            Call Nmc_WriteReg2(No, i, 15, 0)
+            Call Nmc_WriteReg2(No, i, AXIS_ALL, 0)
 
             ' レジスタ３　設定〈すべての軸〉
-            Call Nmc_WriteReg3(No, i, 15, 0)
+            Call Nmc_WriteReg3(No, i, AXIS_ALL, 0)
 
             ' レジスタ４　設定〈軸ごと〉
             Call Nmc_WriteReg4(No, i, 0)
@@ -49,40 +48,40 @@ Module Module1
             Call Nmc_WriteReg5(No, i, 0)
 
             ' =====加減速オフセット値設定=====
-            Call Nmc_AccOfst(No, i, 15, 0)
+            Call Nmc_AccOfst(No, i, AXIS_ALL, 0)
 
             ' =====速度レンジ設定=====
-            Call Nmc_Range(No, i, 15, 800000)
+            Call Nmc_Range(No, i, AXIS_ALL, 800000)
 
             ' =====　加速度ジャーク　設定　=====
-            Call Nmc_Jerk(No, i, 15, 1010)
+            Call Nmc_Jerk(No, i, AXIS_ALL, 1010)
 
             ' =====　加速度レート　設定　=====
-            Call Nmc_Acc(No, i, 15, 100)
+            Call Nmc_Acc(No, i, AXIS_ALL, 100)
 
             ' =====　減速度レート　設定　=====
-            Call Nmc_Dec(No, i, 15, 100)
+            Call Nmc_Dec(No, i, AXIS_ALL, 100)
 
             ' =====　初速度設定　=====
-            Call Nmc_StartSpd(No, i, 15, 100)
+            Call Nmc_StartSpd(No, i, AXIS_ALL, 100)
 
             ' =====　速度設定　=====
-            Call Nmc_Speed(No, i, 15, 1000)
+            Call Nmc_Speed(No, i, AXIS_ALL, 1000)
 
             ' =====　出力パルス数設定　=====
-            Call Nmc_Pulse_VB(No, i, 15, 10000)
+            Call Nmc_Pulse_VB(No, i, AXIS_ALL, 10000)
 
             ' =====　同期カウンタ＋　設定　=====
-            Call Nmc_CompP(No, i, 15, 0)
+            Call Nmc_CompP(No, i, AXIS_ALL, 0)
 
             ' =====　同期カウンタ−　設定　=====
-            Call Nmc_CompM(No, i, 15, 0)
+            Call Nmc_CompM(No, i, AXIS_ALL, 0)
 
             ' =====　チップ内論理位置カウンタＬＰ　設定　=====
-            Call Nmc_Lp(No, i, 15, 0)
+            Call Nmc_Lp(No, i, AXIS_ALL, 0)
 
             ' =====　エンコーダー位置カウンタＥＰ　設定　=====
-            Call Nmc_Ep(No, i, 15, 0)
+            Call Nmc_Ep(No, i, AXIS_ALL, 0)
 
         Next
 
