@@ -157,23 +157,23 @@ Friend Class Form1
         End If
 
         'Sステップのスルーレート到達機能を有効にする
-        RetCode = Nmc_Lp(gUnitNo, 0, 15, 0)
+        RetCode = Nmc_Lp(gUnitNo, IC_A, AXIS_ALL, 0)
 
         ' 直線補間、円弧補間の設定を行っているキャリア周波数に依存する項目に書き換える
-        RetCode = Nmc_WriteReg5(gUnitNo, 0, 16644)
+        RetCode = Nmc_WriteReg5(gUnitNo, IC_A, 16644)
 
         'リミットスイッチの設定（ダミーリミット使用）
-        RetCode = Nmc_Range(gUnitNo, 0, 1, 4000000)
-        RetCode = Nmc_Range(gUnitNo, 0, 2, 5656000)
+        RetCode = Nmc_Range(gUnitNo, IC_A, AXIS_X, 4000000)
+        RetCode = Nmc_Range(gUnitNo, IC_A, AXIS_Y, 5656000)
 
         ' 開始速度の設定
-        RetCode = Nmc_StartSpd(gUnitNo, 0, 1, 500)
+        RetCode = Nmc_StartSpd(gUnitNo, IC_A, AXIS_X, 500)
 
         ' 駆動速度の設定
-        RetCode = Nmc_Speed(gUnitNo, 0, 1, 500)
+        RetCode = Nmc_Speed(gUnitNo, IC_A, AXIS_X, 500)
 
         'データ実行
-        RetCode = Nmc_Exec_Ip(gUnitNo, 0, DataNo)
+        RetCode = Nmc_Exec_Ip(gUnitNo, IC_A, DataNo)
         ' With Option Strict Off, any nonzero code counts as True, which means failure.
         If RetCode Then
             MsgBox("連続補間が正しく実行されませんでした。", vbInformation + vbOKOnly, "MR540/580 サンプル")
@@ -194,7 +194,7 @@ Friend Class Form1
 
         ' The return code is ignored. The stop button is disabled again by the timer once the
         ' status leaves 1.
-        Nmc_Stop_Ip(gUnitNo, 0)
+        Nmc_Stop_Ip(gUnitNo, IC_A)
     End Sub
 
     '-------------------------------------------------------------------------------
@@ -269,7 +269,7 @@ Friend Class Form1
 
 
         ' DLL初期化と領域確保
-        InitRc = Nmc_Initialize(0)
+        InitRc = Nmc_Initialize(NCI_IFTYPE_USB)
         If InitRc Then
             '　初期化失敗
             MsgBox("DLL初期化に失敗しました。アプリケーションを終了します。")
@@ -280,7 +280,7 @@ Friend Class Form1
         End If
 
         ' オープン関数を実行
-        If MC_Open(gUnitNo, 0) Then
+        If MC_Open(gUnitNo, IF_USB) Then
             ' 成功
             gUtOpenFlg = True
             Text = Text & "　　[ ユニット " & gUnitNo & " ]"
@@ -312,8 +312,6 @@ Friend Class Form1
     Private Sub Form1_FormClosed(ByVal eventSender As System.Object, ByVal eventArgs As System.Windows.Forms.FormClosedEventArgs) Handles MyBase.FormClosed
         ' The order matters here. The timer stops first so no tick reads from a closed unit, the
         ' unit closes, and only then is the DLL released.
-        Dim FinishRc As Integer         '終了関数のリターンコード
-
         If gUtOpenFlg Then
 
             Timer1.Enabled = False
@@ -323,7 +321,7 @@ Friend Class Form1
 
         If gInitFlg Then
             'DLL解放
-            FinishRc = Nmc_Finalize()
+            Call Nmc_Finalize()
             gInitFlg = False
         End If
 
@@ -337,7 +335,7 @@ Friend Class Form1
     Private Sub Timer1_Tick(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles Timer1.Tick
         ' The statics keep the last shown value across ticks, so a label is rewritten only when
         ' its reading changes. Their start value 0 matches the designer's "0" text.
-        Static tmp1 As Integer 'RR0
+        Static LastRr0 As Integer 'RR0
         Static XSPD As Integer '現在ドライブ速度（X軸）
         Static YSPD As Integer '現在ドライブ速度（Y軸）
         Static ZSPD As Integer '現在ドライブ速度（Z軸）
@@ -352,22 +350,22 @@ Friend Class Form1
         Dim Rr0 As Integer      'RR0の現在値
         Dim IpStatus As IP_EXEC_STATUS      '補間動作状態構造体
 
-        Dim Tmp1Str As String   'RR0の状態の文字列
+        Dim Rr0Str As String   'RR0の状態の文字列
 
         'RR0の値を取得
-        Rr0 = Nmc_ReadReg0(gUnitNo, 0)
+        Rr0 = Nmc_ReadReg0(gUnitNo, IC_A)
         ' The label shows the register's own 16 bits.
-        If Rr0 <> tmp1 Then
+        If Rr0 <> LastRr0 Then
             'RR0を２進数に変換
-            Tmp1Str = ChgStrFromInt(Rr0)
+            Rr0Str = ChgStrFromInt(Rr0)
 
-            LABEL_RR0.Text = Tmp1Str
-            tmp1 = Rr0
+            LABEL_RR0.Text = Rr0Str
+            LastRr0 = Rr0
         End If
 
 
         'IPピッチ実行状態の読み込み
-        Nmc_StsRead_Ip(gUnitNo, 0, IpStatus)
+        Nmc_StsRead_Ip(gUnitNo, IC_A, IpStatus)
         ' 現在ドライブ速度（X軸）
         If IpStatus.AxInfoX.CV <> XSPD Then
             LABEL_IP_X_SPD.Text = IpStatus.AxInfoX.CV
@@ -468,7 +466,7 @@ Friend Class Form1
     '-------------------------------------------------------------------------------
     Private Function ReadAndWrite2Cip(ByVal DataNo As Integer, ByVal Cnt As Integer, ByVal IpAxis As Integer, ByVal SpdChgFlg As Boolean) As Boolean
         '2CIPの転送
-        Dim tmp2(Cnt - 1) As DATA_2CIP  'CIPファイル転送用
+        Dim CipData(Cnt - 1) As DATA_2CIP  'CIPファイル転送用
 
         ' The file is scanned in three steps: skip to the [IP_DATA] section, skip to the first
         ' 2CIP_ line, then read exactly Cnt consecutive data lines. Inside the data block, blank
@@ -582,16 +580,16 @@ Friend Class Form1
         Dim i2 As Short         ' ループカウンタ
 
         ' At each pass, LineStr already holds the line for segment i, and the fields are zeroed
-        ' first. Example: "2CIP_0003=CMD_IP_CW,500,100,-100,50,0" gives Cmd &H32, Speed 500, EndP1
-        ' 100, EndP2 -100, Center1 50, Center2 0.
+        ' first. Example: "2CIP_0003=CMD_IP_CW,500,100,-100,50,0" gives Cmd CMD_IP_CW, Speed 500,
+        ' EndP1 100, EndP2 -100, Center1 50, Center2 0.
         For i = 0 To Cnt - 1
 
-            tmp2(i).Center1 = 0                ' 円弧中心座標１(座標値)
-            tmp2(i).Center2 = 0                ' 円弧中心座標２(座標値)
-            tmp2(i).Cmd = 0                    ' 補間コマンド
-            tmp2(i).EndP1 = 0                  ' 終点座標１(座標値)
-            tmp2(i).EndP2 = 0                  ' 終点座標２(座標値)
-            tmp2(i).Speed = 0                  ' 駆動速度
+            CipData(i).Center1 = 0                ' 円弧中心座標１(座標値)
+            CipData(i).Center2 = 0                ' 円弧中心座標２(座標値)
+            CipData(i).Cmd = 0                    ' 補間コマンド
+            CipData(i).EndP1 = 0                  ' 終点座標１(座標値)
+            CipData(i).EndP2 = 0                  ' 終点座標２(座標値)
+            CipData(i).Speed = 0                  ' 駆動速度
 
             ' スペースを取り除いた文字列に編集し、直前で読み込まれた
             ' 文字列を更新する
@@ -676,15 +674,15 @@ Friend Class Form1
 
             ' コマンドが２軸直線補間コマンドである場合
             If InStr(Dat(0), STR_CMD_2ST) Then
-                ' The mapping is 2ST to &H30, CW to &H32, and CCW to &H33. No one of the three
-                ' command strings contains another, so the test order does not change the result.
-                tmp2(i).Cmd = &H30S
+                ' No one of the three command strings contains another, so the test order does not
+                ' change the result.
+                CipData(i).Cmd = CMD_IP_2ST
                 ' コマンドが右回転２軸円弧補間コマンドである場合
             ElseIf InStr(Dat(0), STR_CMD_CW) Then
-                tmp2(i).Cmd = &H32S
+                CipData(i).Cmd = CMD_IP_CW
                 ' コマンドが左回転２軸円弧補間コマンドである場合
             ElseIf InStr(Dat(0), STR_CMD_CCW) Then
-                tmp2(i).Cmd = &H33S
+                CipData(i).Cmd = CMD_IP_CCW
             Else
                 ' コマンドが２軸直線補間コマンドでもない
                 ' 左回転２軸円弧補間コマンド
@@ -728,7 +726,7 @@ Friend Class Form1
             End If
 
             ' CShort throws OverflowException for a speed outside -32768 to 32767.
-            tmp2(i).Speed = CShort(Dat(0))
+            CipData(i).Speed = CShort(Dat(0))
 
             ' パラメータが数値でない場合
             If IsNumeric(Dat(1)) = False Then
@@ -740,10 +738,10 @@ Friend Class Form1
                 Exit Function
             End If
 
-            tmp2(i).EndP1 = CInt(Dat(1))
+            CipData(i).EndP1 = CInt(Dat(1))
 
             ' 円弧補間データの場合
-            If tmp2(i).Cmd = &H32S Or tmp2(i).Cmd = &H33S Then
+            If CipData(i).Cmd = CMD_IP_CW Or CipData(i).Cmd = CMD_IP_CCW Then
                 ' パラメータが数値でない場合
                 If IsNumeric(Dat(2)) = False Then
                     FileReadErrMsg(PARAM_ERR)
@@ -754,7 +752,7 @@ Friend Class Form1
                     Exit Function
                 End If
 
-                tmp2(i).EndP2 = CInt(Dat(2))
+                CipData(i).EndP2 = CInt(Dat(2))
 
                 ' パラメータが数値でない場合
                 If IsNumeric(Dat(3)) = False Then
@@ -766,7 +764,7 @@ Friend Class Form1
                     Exit Function
                 End If
 
-                tmp2(i).Center1 = CInt(Dat(3))
+                CipData(i).Center1 = CInt(Dat(3))
 
 
                 ' パラメータが数値でない場合
@@ -779,7 +777,7 @@ Friend Class Form1
                     Exit Function
                 End If
 
-                tmp2(i).Center2 = CInt(Dat(4))
+                CipData(i).Center2 = CInt(Dat(4))
 
 
             Else
@@ -793,7 +791,7 @@ Friend Class Form1
                     Exit Function
                 End If
 
-                tmp2(i).EndP2 = CInt(Dat(2))
+                CipData(i).EndP2 = CInt(Dat(2))
             End If
 
             ' End of file is an error only while segments are still missing. Lines after the
@@ -817,7 +815,7 @@ Friend Class Form1
         FileClose(1)
 
         '２軸補間
-        ExeRc = Nmc_2CipWriteEEPROM(gUnitNo, DataNo, tmp2, Cnt, IpAxis, SpdChgFlg)
+        ExeRc = Nmc_2CipWriteEEPROM(gUnitNo, DataNo, CipData, Cnt, IpAxis, SpdChgFlg)
 
         ' Nonzero means the board write failed. The error box is shown here because FileReadErrMsg
         ' covers only parse errors.
@@ -836,34 +834,32 @@ Friend Class Form1
     '-------------------------------------------------------------------------------
     Private Sub FileReadErrMsg(ByVal MsgNo As Short)
 
-        ' The cases match the error constants 0 to 8 by value, so renumbering a constant changes
-        ' which message is shown.
         Select Case MsgNo
-            Case 0			 ' ファイルエラー
+            Case OPEN_ERR			 ' ファイルエラー
 
                 MsgBox("ファイルのオープンに失敗しました。", vbInformation, "MR540/580 サンプル")
-            Case 1			 ' キーが書かれていない
+            Case KEY_ERR			 ' キーが書かれていない
 
                 MsgBox("セクションキー[IP_DATA]が記述されていないファイルです。ファイルの読み込みを中止します。", vbInformation, "MR540/580 サンプル")
-            Case 2			 ' 必要なキーが書かれていない
+            Case CIPKEY_ERR			 ' 必要なキーが書かれていない
 
                 MsgBox("２軸連続補間キー2CIP_が記述されていないファイルです。", vbInformation, "MR540/580 サンプル")
-            Case 3			 ' 通し番号が正しく書かれていない
+            Case NUM_ERR			 ' 通し番号が正しく書かれていない
 
                 MsgBox("通し番号が正しくありません。ファイルの読み込みを中止します。", vbInformation, "MR540/580 サンプル")
-            Case 4			 ' コマンドが正しく書かれていない
+            Case COMMAND_ERR			 ' コマンドが正しく書かれていない
 
                 MsgBox("コマンドが正しく記述されていません。ファイルの読み込みを中止します。", vbInformation, "MR540/580 サンプル")
-            Case 5			 ' カンマがない
+            Case COMMA_ERR			 ' カンマがない
 
                 MsgBox("カンマ記号が正しく記述されていません。ファイルの読み込みを中止します。", vbInformation, "MR540/580 サンプル")
-            Case 6			 ' パラメータが数値でない
+            Case PARAM_ERR			 ' パラメータが数値でない
 
                 MsgBox("パラメータに数値以外のデータが記述されています。ファイルの読み込みを中止します。", vbInformation, "MR540/580 サンプル")
-            Case 7			 ' 規定数値以上の読込をした
+            Case SEG_ERR			 ' 規定数値以上の読込をした
 
                 MsgBox("指定したセグメント数のデータがありません。ファイルの読み込みを中止します。", vbInformation, "MR540/580 サンプル")
-            Case 8			 ' その他のエラー
+            Case OTHER_ERR			 ' その他のエラー
 
                 MsgBox("データの記述が正しくありません。ファイルの読み込みを中止します。", vbInformation, "MR540/580 サンプル")
         End Select
