@@ -18,11 +18,11 @@ Module MR540_DLL
     '----------------------------------------------------
     ' 書き込みレジスタ
     '----------------------------------------------------
-    Public Const MCX_WR0 As Short = 0    ' 軸速度レンジレジスタ
     ''' <summary>
     ''' Write register numbers 0..7 reuse the same values as the read registers. Whether a number
     ''' means WRn or RRn depends only on whether it is passed to a write call or a read call.
     ''' </summary>
+    Public Const MCX_WR0 As Short = 0    ' 軸速度レンジレジスタ
     Public Const MCX_WR1 As Short = 1    ' 軸ジャークレジスタ
     Public Const MCX_WR2 As Short = 2    ' 軸加速度レジスタ
     Public Const MCX_WR3 As Short = 3    ' 軸減速度レジスタ
@@ -35,12 +35,12 @@ Module MR540_DLL
     ' 読み込みレジスタ
     '----------------------------------------------------
     Public Const MCX_RR0 As Short = 0    ' LPレジスタ
+    Public Const MCX_RR1 As Short = 1    ' EPレジスタ
+    Public Const MCX_RR2 As Short = 2    ' 軸速度レジスタ
     ''' <summary>
     ''' RR3 has a constant here, but no dedicated Nmc_ReadReg3 call is declared. Read it through
     ''' Nmc_ReadReg or Nmc_ReadRegSetAxis with this number.
     ''' </summary>
-    Public Const MCX_RR1 As Short = 1    ' EPレジスタ
-    Public Const MCX_RR2 As Short = 2    ' 軸速度レジスタ
     Public Const MCX_RR3 As Short = 3    ' SDレジスタ
     Public Const MCX_RR4 As Short = 4    ' IPステータスレジスタ
     Public Const MCX_RR5 As Short = 5    ' 速度バッファレジスタ
@@ -175,22 +175,22 @@ Module MR540_DLL
     '==================================================================--
 
     ' ***** 軸情報構造体 *****
+    ''' <summary>
+    ''' Two Integers and one Short take 10 bytes. With default alignment the structure pads to
+    ''' 12 bytes, so each nested AX_INFO in IP_EXEC_STATUS occupies 12.
+    ''' </summary>
     Structure AX_INFO
-        ''' <summary>
-        ''' Two Integers and one Short take 10 bytes. With default alignment the structure pads to
-        ''' 12 bytes, so each nested AX_INFO in IP_EXEC_STATUS occupies 12.
-        ''' </summary>
         Dim Lp As Integer ' LP値
         Dim Ep As Integer ' EP値		
         Dim CV As Short   ' 現在速度 
     End Structure
 
     ' ***** 2軸ブレークポイントコマンド用構造体 *****
+    ''' <summary>
+    ''' Pass positions are Short, so each one is limited to -32768..32767. End points in the CIP
+    ''' structures are Integer.
+    ''' </summary>
     Structure DATA_2BP
-        ''' <summary>
-        ''' Pass positions are Short, so each one is limited to -32768..32767. End points in the CIP
-        ''' structures are Integer.
-        ''' </summary>
         Dim Bp1p As Short ' X軸通過位置(＋)
         Dim Bp1m As Short ' X軸通過位置(－)
         Dim Bp2p As Short ' Y軸通過位置(＋)
@@ -198,11 +198,11 @@ Module MR540_DLL
     End Structure
 
     ' ***** 2軸円弧補間コマンド用構造体 *****
+    ''' <summary>
+    ''' Two Shorts followed by four Integers gives 2 + 2 + 16 = 20 bytes with no padding,
+    ''' because the Integers start on a 4-byte boundary.
+    ''' </summary>
     Structure DATA_2CIP
-        ''' <summary>
-        ''' Two Shorts followed by four Integers gives 2 + 2 + 16 = 20 bytes with no padding,
-        ''' because the Integers start on a 4-byte boundary.
-        ''' </summary>
         Dim Cmd As Short         ' コマンド
         Dim Speed As Short       ' 運転速度
         Dim EndP1 As Integer     ' X軸終点座標
@@ -222,11 +222,11 @@ Module MR540_DLL
     End Structure
 
     ' ***** 3軸補間コマンド用構造体 *****
+    ''' <summary>
+    ''' The field order here differs from DATA_2CIP: there is no Cmd field and Speed comes last.
+    ''' Three Integers plus a Short is 14 bytes, padded to 16 under default alignment.
+    ''' </summary>
     Structure DATA_3CIP
-        ''' <summary>
-        ''' The field order here differs from DATA_2CIP: there is no Cmd field and Speed comes last.
-        ''' Three Integers plus a Short is 14 bytes, padded to 16 under default alignment.
-        ''' </summary>
         Dim EndP1 As Integer ' 終点座標Ｘ
         Dim EndP2 As Integer ' 終点座標Ｙ
         Dim EndP3 As Integer ' 終点座標Ｚ
