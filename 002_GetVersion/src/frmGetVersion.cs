@@ -214,9 +214,9 @@ namespace GetVersion {
 
             // RS232C通信可能かの判定の初回処理
             if (comPhase == 0) {
-                Regex reg1 = new Regex("NOVA electronics USB to RS232C Converter Virtual COM Port");
+                Regex converterName = new Regex("NOVA electronics USB to RS232C Converter Virtual COM Port");
                 // Takes the port name, COM1 to COM999, out of the device name.
-                Regex reg2 = new Regex("(COM[1-9][0-9]?[0-9]?)");
+                Regex portName = new Regex("(COM[1-9][0-9]?[0-9]?)");
 
                 ManagementClass mc = new ManagementClass("Win32_PnPEntity");
                 ManagementObjectCollection collection = mc.GetInstances();
@@ -224,7 +224,7 @@ namespace GetVersion {
                 int count = 0;
                 foreach (ManagementObject m in collection) {
                     object propValue = m.GetPropertyValue("Name");
-                    if (propValue != null && reg1.IsMatch(propValue.ToString()) && reg2.IsMatch(propValue.ToString())) {
+                    if (propValue != null && converterName.IsMatch(propValue.ToString()) && portName.IsMatch(propValue.ToString())) {
                         // comPortCount indexes the next matching converter to try. It advances
                         // before Open, so a failed open or a wrong board moves on to the next
                         // converter. The button resets it to 0.
@@ -234,7 +234,7 @@ namespace GetVersion {
                                     netPhase = 1;
                                 }
                                 comPortCount++;
-                                serialPort.PortName = reg2.Match(propValue.ToString()).Value;
+                                serialPort.PortName = portName.Match(propValue.ToString()).Value;
                                 serialPort.Open();
                                 setInterval(1);
                                 comPhase++;
@@ -329,7 +329,7 @@ namespace GetVersion {
             GetVersionMain();
         }
 
-        private delegate void MyDelegate(int interval);
+        private delegate void SetIntervalDelegate(int interval);
 
         private void setInterval(int interval) {
             timerView.Interval = interval;
@@ -345,7 +345,7 @@ namespace GetVersion {
                 stream.ReadTimeout = 10000;
                 stream.WriteTimeout = 10000;
                 netPhase = 4;
-                MyDelegate d = new MyDelegate(setInterval);
+                SetIntervalDelegate d = new SetIntervalDelegate(setInterval);
                 object[] args = { 1 };
                 // The timer belongs to the UI thread, so this accept thread marshals setInterval
                 // through Invoke.
